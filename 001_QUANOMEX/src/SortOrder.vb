@@ -1,0 +1,7 @@
+''' <summary>
+''' Sort direction. Ascending is 0 and Descending 1.
+''' </summary>
+Public Enum SortOrder
+   Ascending
+   Descending
+End Enum

@@ -1,0 +1,39 @@
+''' <summary>
+''' Wraps the design-time folder picker. The picker only offers file-system folders and opens at the
+''' desktop.
+''' </summary>
+Public Class clsFolderBrowser
+       Inherits System.Windows.Forms.Design.FolderNameEditor
+       Private mo_FB As New FolderNameEditor.FolderBrowser
+
+       Public Sub New()
+        mo_FB.Style = FolderNameEditor.FolderBrowserStyles.RestrictToFilesystem
+        mo_FB.StartLocation = FolderNameEditor.FolderBrowserFolder.Desktop
+        End Sub
+
+       Public Overloads Sub ShowDialog()
+              mo_FB.ShowDialog()
+       End Sub
+
+    Public ReadOnly Property DirectoryPath() As String
+        Get
+            Return mo_FB.DirectoryPath
+        End Get
+       End Property
+
+    Public ReadOnly Property Cancelled() As Boolean
+        Get
+            ' The picker gives no dialog result, so an empty path is read as cancelled.
+            If mo_FB.DirectoryPath.Length = 0 Then
+                Return True
+            End If
+            Return False
+        End Get
+       End Property
+
+    Public WriteOnly Property Description() As String
+        Set(ByVal Value As String)
+            mo_FB.Description = Value
+        End Set
+    End Property
+End Class
