@@ -102,7 +102,7 @@ Public Class clsCache
                               lstrCacheName = lobjNode.Attributes("file").Value
                               ' This is the .uxx source in the cache folder. The install target is
                               ' built below from the real file's extension.
-                              lstrDestination = lstrPath & "cache\" & lstrCacheName & ".uxx"
+                              lstrDestination = lstrPath & "Cache\" & lstrCacheName & ".uxx"
 
                               If InStr(lstrCacheName, "-") > 0 Then
                                      lstrFilename = GetFilenameFromCache(Left(lstrCacheName, (InStr(lstrCacheName, "-") - 1)), lstrPath)
@@ -163,7 +163,7 @@ Public Class clsCache
 			
 			For Each lobjNode In lobjNodes
                               lstrFilename = lobjNode.Attributes("file").Value
-                              lstrCacheName = lstrPath & "cache\" & lstrFilename & ".uxx"
+                              lstrCacheName = lstrPath & "Cache\" & lstrFilename & ".uxx"
 
                               If System.IO.File.Exists(lstrCacheName) = True Then
                                      System.IO.File.Delete(lstrCacheName)

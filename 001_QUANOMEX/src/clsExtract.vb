@@ -11,12 +11,6 @@ Public Class clsExtract
     'Store the form object that has been passed to this
     Private mfrmMain As frmMain
 
-    'So that we can write to an ini file
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias _
-        "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
-        ByVal lpKeyName As String, ByVal lpString As String, _
-        ByVal lpFileName As String) As Long
-
     '-------------------------------------------------------------------------------------------------------
 
     Public WriteOnly Property frmForm()
@@ -359,7 +353,7 @@ CloseFunction:
                 larrLine = New String(1) {}
                 larrLine(0) = Left(lstrLine, InStr(1, lstrLine, "=") - 1)
                 larrLine(1) = Right(lstrLine, Len(lstrLine) - InStr(1, lstrLine, "="))
-                WritePrivateProfileString(lstrCurrentSection, larrLine(0), larrLine(1), pstrDestination & "system\" & Path.GetFileName(pstrIniFile))
+                WritePrivateProfileString(lstrCurrentSection, larrLine(0), larrLine(1), pstrDestination & "System\" & Path.GetFileName(pstrIniFile))
             End If
 
             lstrLine = lobjStream.ReadLine()
@@ -511,7 +505,7 @@ closeFunction:
                         If InStr(1, larrLine(1), "Name:") > 0 And InStr(1, larrLine(1), "Age:") > 0 And _
                             InStr(1, larrLine(1), "Race:") > 0 And InStr(1, larrLine(1), "Data:") > 0 Then
 
-                            WritePrivateProfileString("DecoText", larrLine(0), larrLine(1), pstrDestination & "system\XPlayers.INT")
+                            WritePrivateProfileString("DecoText", larrLine(0), larrLine(1), pstrDestination & "System\XPlayers.INT")
                             lstrMerged = "Merged with XPlayers.INT"
                         End If
                     End If

@@ -1,14 +1,13 @@
 ''' <summary>
-''' Wraps the design-time folder picker. The picker only offers file-system folders and opens at the
+''' Wraps the framework's folder picker. The picker only offers file-system folders and opens at the
 ''' desktop.
 ''' </summary>
 Public Class clsFolderBrowser
        Inherits System.Windows.Forms.Design.FolderNameEditor
-       Private mo_FB As New FolderNameEditor.FolderBrowser
+       Private mo_FB As New FolderBrowserDialog
 
        Public Sub New()
-        mo_FB.Style = FolderNameEditor.FolderBrowserStyles.RestrictToFilesystem
-        mo_FB.StartLocation = FolderNameEditor.FolderBrowserFolder.Desktop
+        mo_FB.RootFolder = Environment.SpecialFolder.Desktop
         End Sub
 
        Public Overloads Sub ShowDialog()
@@ -17,14 +16,14 @@ Public Class clsFolderBrowser
 
     Public ReadOnly Property DirectoryPath() As String
         Get
-            Return mo_FB.DirectoryPath
+            Return mo_FB.SelectedPath
         End Get
        End Property
 
     Public ReadOnly Property Cancelled() As Boolean
         Get
-            ' The picker gives no dialog result, so an empty path is read as cancelled.
-            If mo_FB.DirectoryPath.Length = 0 Then
+            ' A cancelled picker leaves the path empty, so an empty path is read as cancelled.
+            If mo_FB.SelectedPath.Length = 0 Then
                 Return True
             End If
             Return False

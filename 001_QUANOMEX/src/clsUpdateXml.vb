@@ -143,8 +143,7 @@ Finish:
             End Using
 
             If lobjXML.SelectNodes("//*").Count <> lintCount Then
-                ' On Windows this differing case still names the same file that was loaded above.
-                lobjXML.Save("officialfiles.xml")
+                lobjXML.Save("OfficialFiles.xml")
                 MessageBox.Show("Official Files definition updated", "QUANOMEX for UT2003", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 MessageBox.Show("Official Files definition is up to date", "QUANOMEX for UT2003", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -7,11 +7,6 @@ Imports System.Reflection
 
 Public Class frmMain
     ''' <summary>
-    ''' Passing -1 for both sizes asks Windows to trim the process working set as far as it can.
-    ''' </summary>
-    Private Declare Function SetProcessWorkingSetSize Lib "kernel32" (ByVal hProcess As IntPtr, ByVal dwMinimumWorkingSetSize As Integer, ByVal dwMaximumWorkingSetSize As Integer) As Integer
-
-    ''' <summary>
     ''' Ends with a backslash when chosen through BrowseToFolder.
     ''' </summary>
     Private mstrFolder As String
@@ -898,16 +893,16 @@ Public Class frmMain
         objDoc = New XmlDocument
         ' With no log file present, the list and the toolbar are left exactly as the previous tab
         ' set them.
-        If System.IO.File.Exists(Application.StartupPath & "\InstallLog.XML") = False Then Exit Function
+        If System.IO.File.Exists(Application.StartupPath & "\InstallLog.xml") = False Then Exit Function
 
-        objDoc.Load(Application.StartupPath & "\InstallLog.XML")
+        objDoc.Load(Application.StartupPath & "\InstallLog.xml")
         objExtract = New clsExtract
         ' The log is validated and written back to disk every time this tab is set up, before
         ' anything is shown.
         strValidationRecord = objExtract.ValidateCacheFiles(objDoc.OuterXml)
         objDoc.LoadXml(strValidationRecord)
         objExtract = Nothing
-        objDoc.Save(Application.StartupPath & "\InstallLog.XML")
+        objDoc.Save(Application.StartupPath & "\InstallLog.xml")
 
         lvwInstallLog.Items.Clear()
         objListview = New clsListview
