@@ -33,10 +33,10 @@ Public Class clsShell
                         ' Remove any dir params from the filepath
                         strFilePath = Replace(strFilePath, " ""%1""", "")
 
-                        ' Check filename contains " marks if it has spaces
-                        If InStr(pstrFilename, " ") > 0 And Left(pstrFilename, 1) <> """" Then
-                            ' Quoting keeps a path with spaces as one argument. A path that is
-                            ' already quoted is left alone.
+                        ' Quote the filename unless it is quoted already
+                        If Left(pstrFilename, 1) <> """" Then
+                            ' Quoting keeps the path as one argument, with its spaces and
+                            ' backslashes. A path that is already quoted is left alone.
                             pstrFilename = """" & pstrFilename & """"
                         End If
 
@@ -85,8 +85,8 @@ Public Class clsShell
                 pfrm.WindowState = FormWindowState.Minimized
 
                 ' Only the map's file name goes to the game, with the bot count appended, e.g.
-                ' "Map.ut2?numbots=4", quoted as a single argument.
-                objProcess = System.Diagnostics.Process.Start(chr(34) & pstrUT2003Folder & "System\UT2003.exe" & chr(34), chr(34) & System.IO.Path.GetFileName(pstrPath) & "?numbots=" & lngBots & chr(34))
+                ' "Map.ut2?numbots=4", quoted as a single argument. The program path goes unquoted.
+                objProcess = System.Diagnostics.Process.Start(pstrUT2003Folder & "System\UT2003.exe", chr(34) & System.IO.Path.GetFileName(pstrPath) & "?numbots=" & lngBots & chr(34))
                 objProcess.WaitForExit()
 
                 objProcess = Nothing
@@ -100,7 +100,7 @@ Public Class clsShell
 
             Try
                 ' The installer is not waited for, so this returns as soon as it starts.
-                System.Diagnostics.Process.Start(chr(34) & pstrUT2003Folder & "System\Setup.exe" & chr(34), "install " & chr(34) & pstrPath & chr(34))
+                System.Diagnostics.Process.Start(pstrUT2003Folder & "System\Setup.exe", "install " & chr(34) & pstrPath & chr(34))
             Catch ex As Exception
                 MsgBox("Unable to install ut2mod", MsgBoxStyle.Information)
             End Try

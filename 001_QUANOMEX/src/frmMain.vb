@@ -634,8 +634,8 @@ Public Class frmMain
 
             objProcess = New System.Diagnostics.Process
             objProcess.StartInfo.FileName() = Application.StartupPath & "\" & "DalvaLia.exe"
-            objProcess.StartInfo.Arguments() = strFullpath & "," & strThumbnailDir & "," & Me.Handle.ToString
-            ' The helper receives its three values as one comma-joined argument string (file path,
+            objProcess.StartInfo.Arguments() = Chr(34) & strFullpath & "," & strThumbnailDir & "," & Me.Handle.ToString & Chr(34)
+            ' The helper receives its three values as one quoted, comma-joined argument (file path,
             ' thumbnail folder, then this window's handle), not as separate space-delimited
             ' arguments.
             objProcess.StartInfo.UseShellExecute() = False

@@ -1,0 +1,28 @@
+#!/usr/bin/env bash
+# Starts QUANOMEX on this machine. Lays out a working copy of the stand-in game (stubs/UT2003) in
+# .run/, registers it as the game's installer does, and a player for .ogg files, in a registry of
+# its own (.run/registry); starts the stand-in update site and points the program's web requests
+# at it; then runs QUANOMEX under Mono from its output folder, under Xvfb where there is no display.
+set -e
+top=$(cd "$(dirname "$0")" && pwd)
+run=$top/.run
+bin=$top/001_QUANOMEX/src/bin/Debug
+[ -f "$bin/QUANOMEX.exe" ] || dotnet build "$top/QUANOMEX.sln"
+mkdir -p "$run"
+[ -d "$run/UT2003" ] || cp -r "$top/stubs/UT2003" "$run/UT2003"
+cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/UT2003/System/UT2003.exe"
+cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/UT2003/System/Setup.exe"
+cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/Player.exe"
+export MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all
+csharp -e "var k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\Unreal Technology\Installed Apps\UT2003\"); k.SetValue(\"Folder\", \"$run/UT2003\");
+Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(\".ogg\").SetValue(\"\", \"OggFile\");
+Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(@\"OggFile\shell\open\command\").SetValue(\"\", \"$run/Player.exe \\\"%1\\\"\");"
+port=${UPDATE_SITE_PORT:-8731}
+mono "$top/stubs/UpdateSite/bin/Debug/UpdateSite.exe" "$top/stubs/UpdateSite/site" "$port" > "$run/updatesite.log" 2>&1 &
+trap 'kill $! 2>/dev/null' EXIT
+export http_proxy=http://127.0.0.1:$port
+if [ -z "$DISPLAY" ]; then
+  Xvfb :99 -screen 0 1280x1024x24 > /dev/null 2>&1 &
+  export DISPLAY=:99
+fi
+cd "$bin" && mono QUANOMEX.exe
