@@ -1,0 +1,117 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: a registry and folders of their own, a game folder laid out as the game
+''' installs it, and calls into the forms' private members as their event handlers make them.
+''' </summary>
+Public Module Helpers
+
+    Public Const AppKey As String = "Software\evbelor.com\QUANOMEX\Games\UT2003\"
+    Public Const GameKey As String = "Software\Unreal Technology\Installed Apps\UT2003"
+
+    Sub New()
+        ' The program's settings go to a registry folder of the tests' own.
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", NewTempDir())
+    End Sub
+
+    Public Function NewTempDir() As String
+        Dim lstrDir As String = Path.Combine(Path.GetTempPath(), "quanomex-tests", Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(lstrDir)
+        Return lstrDir
+    End Function
+
+    ''' <summary>
+    ''' Clears the settings and the install log, and returns a new game folder, registered as the
+    ''' program's own setting.
+    ''' </summary>
+    Public Function NewGame(Optional ByVal pstrLeaveOut As String = "") As String
+        Dim lstrGame As String = NewTempDir()
+        ClearKey(AppKey)
+        ClearKey(GameKey)
+        File.Delete(Path.Combine(Application.StartupPath, "InstallLog.xml"))
+        For Each lstrFolder As String In {"Maps", "Music", "Textures", "StaticMeshes", "Sounds", "System", "Animations", "KarmaData", "Cache"}
+            If lstrFolder <> pstrLeaveOut Then Directory.CreateDirectory(lstrGame & lstrFolder)
+        Next
+        SetValue("UT2003_Dir", lstrGame.TrimEnd("/"c))
+        Return lstrGame
+    End Function
+
+    ' Mono keeps the keys that the program left open, so values are cleared rather than keys deleted.
+    Public Sub ClearKey(ByVal pstrKey As String)
+        Using lobjKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(pstrKey)
+            For Each lstrName As String In lobjKey.GetValueNames()
+                lobjKey.DeleteValue(lstrName)
+            Next
+        End Using
+    End Sub
+
+    Public Sub SetValue(ByVal pstrName As String, ByVal pobjValue As Object)
+        Using lobjKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(AppKey)
+            lobjKey.SetValue(pstrName, pobjValue)
+        End Using
+    End Sub
+
+    Public Function MakeZip(ByVal pstrZip As String, ByVal ParamArray pstrEntries() As String) As String
+        ' Entries come in pairs: name, then content.
+        Using lobjZip As Compression.ZipArchive = Compression.ZipFile.Open(pstrZip, Compression.ZipArchiveMode.Create)
+            For i As Integer = 0 To pstrEntries.Length - 1 Step 2
+                Using lobjWriter As New StreamWriter(lobjZip.CreateEntry(pstrEntries(i)).Open())
+                    lobjWriter.Write(pstrEntries(i + 1))
+                End Using
+            Next
+        End Using
+        Return pstrZip
+    End Function
+
+    Public Function CallPrivate(ByVal pobjTarget As Object, ByVal pstrName As String, ByVal ParamArray pobjArgs() As Object) As Object
+        Return pobjTarget.GetType().GetMethod(pstrName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(pobjTarget, pobjArgs)
+    End Function
+
+    Public Function GetPrivate(ByVal pobjTarget As Object, ByVal pstrName As String) As Object
+        Return pobjTarget.GetType().GetField(pstrName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(pobjTarget)
+    End Function
+
+    ''' <summary>
+    ''' Opens the main window as the program does, and returns it.
+    ''' </summary>
+    Public Function OpenMain() As frmMain
+        Dim lfrmMain As New frmMain
+        lfrmMain.Show()
+        Application.DoEvents()
+        Return lfrmMain
+    End Function
+
+End Module
+
+''' <summary>
+''' Answers the message boxes that the code under test shows: a timer on the test's thread finds
+''' each open message box, records its text and closes it with the answer the test chose.
+''' </summary>
+Public Class MsgBoxes
+    Implements IDisposable
+
+    Public ReadOnly Texts As New Collections.Generic.List(Of String)
+    Private ReadOnly mintAnswer As DialogResult
+    Private WithEvents mobjTimer As New Timer
+
+    Public Sub New(Optional ByVal pintAnswer As DialogResult = DialogResult.Yes)
+        mintAnswer = pintAnswer
+        mobjTimer.Interval = 50
+        mobjTimer.Start()
+    End Sub
+
+    Private Sub mobjTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mobjTimer.Tick
+        For Each lobjForm As Form In New Collections.ArrayList(Application.OpenForms)
+            If lobjForm.GetType().Name = "MessageBoxForm" And lobjForm.Visible Then
+                Texts.Add(CStr(lobjForm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lobjForm)))
+                lobjForm.DialogResult = mintAnswer
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjTimer.Dispose()
+    End Sub
+End Class
