@@ -13,7 +13,9 @@ mkdir -p "$run"
 cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/UT2003/System/UT2003.exe"
 cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/UT2003/System/Setup.exe"
 cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/Player.exe"
-export MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all
+# MONO_PATH: Mono takes the folder of "...\DalvaLia.exe" or "...\Unrar.exe" for one level up, so
+# the helpers find the assemblies beside them through it.
+export MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all MONO_PATH=$bin
 csharp -e "var k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\Unreal Technology\Installed Apps\UT2003\"); k.SetValue(\"Folder\", \"$run/UT2003\");
 Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(\".ogg\").SetValue(\"\", \"OggFile\");
 Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(@\"OggFile\shell\open\command\").SetValue(\"\", \"$run/Player.exe \\\"%1\\\"\");"
