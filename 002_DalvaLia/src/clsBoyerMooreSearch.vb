@@ -92,6 +92,14 @@ Public Class clsBoyerMooreSearch
                 ' its last occurrence to the pattern end.
                 mintSkipTable(mbytToFind(i)) = mintFindLen - i - 1
             Next i
+            'A wildcard matches any byte, so no skip may jump past its position
+            For i = 0 To mintFindLen - 1
+                If mbytToFind(i) = mbytWildCard Then
+                    For j As Integer = 0 To 255
+                        mintSkipTable(j) = Math.Min(mintSkipTable(j), mintFindLen - i - 1)
+                    Next j
+                End If
+            Next i
             'Reset index position
             ResetIndex()
         End Set

@@ -11,9 +11,21 @@ Public Module Helpers
     Public Const AppKey As String = "Software\evbelor.com\QUANOMEX\Games\UT2003\"
     Public Const GameKey As String = "Software\Unreal Technology\Installed Apps\UT2003"
 
+    ''' <summary>
+    ''' The tests' own build folder, which holds the program and its helpers.
+    ''' </summary>
+    Public ReadOnly BinDir As String = Path.GetDirectoryName(New Uri(GetType(Helpers).Assembly.CodeBase).LocalPath)
+
     Sub New()
         ' The program's settings go to a registry folder of the tests' own.
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", NewTempDir())
+        ' Under dotnet test, Mono's Application.StartupPath is the test host's folder, not the
+        ' program's: the files the program looks for there are laid out beside it, and the helpers
+        ' find their assemblies through MONO_PATH, as start.sh sets it.
+        Environment.SetEnvironmentVariable("MONO_PATH", BinDir)
+        For Each lstrFile As String In {"managefiles.xml", "DalvaLia.exe", "Unrar.exe"}
+            File.Copy(Path.Combine(BinDir, lstrFile), Path.Combine(Application.StartupPath, lstrFile), True)
+        Next
     End Sub
 
     Public Function NewTempDir() As String
@@ -82,6 +94,22 @@ Public Module Helpers
         Application.DoEvents()
         Return lfrmMain
     End Function
+
+    ''' <summary>
+    ''' Opens View Installed Files and clicks the type of that name in its tree.
+    ''' </summary>
+    Public Sub ClickType(ByVal pfrmMain As frmMain, ByVal pstrType As String)
+        pfrmMain.tabMain.SelectedIndex = 2
+        CallPrivate(pfrmMain, "tabMain_Click", pfrmMain.tabMain, EventArgs.Empty)
+        Application.DoEvents()
+        For Each lobjGroup As TreeNode In pfrmMain.tvwFolders.Nodes(0).Nodes
+            For Each lobjType As TreeNode In lobjGroup.Nodes
+                If lobjType.Text = pstrType Then
+                    CallPrivate(pfrmMain, "tvwFolders_MouseDown", pfrmMain.tvwFolders, New MouseEventArgs(MouseButtons.Left, 1, lobjType.Bounds.X + 2, lobjType.Bounds.Y + 2, 0))
+                End If
+            Next
+        Next
+    End Sub
 
 End Module
 
