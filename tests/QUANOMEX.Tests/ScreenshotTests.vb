@@ -6,30 +6,6 @@ Imports DalvaLia
 Public Class ScreenshotTests
 
     ''' <summary>
-    ''' One embedded screenshot as Screenshots.vb finds it: the marker 64,128 at P, 512 as Int16 at
-    ''' P-17 (or 34 there and 512 at P-16), 256 at P-10, the kind at P+2, the image from P+3.
-    ''' </summary>
-    Private Function Shot(ByVal pbytKind As Byte, ByVal pbytImage() As Byte, Optional ByVal pblnShifted As Boolean = False) As Byte()
-        Dim lbytShot(22 + pbytImage.Length) As Byte
-        If pblnShifted Then lbytShot(3) = 34 : lbytShot(5) = 2 Else lbytShot(4) = 2
-        lbytShot(11) = 1
-        lbytShot(20) = 64 : lbytShot(21) = 128 : lbytShot(22) = pbytKind
-        pbytImage.CopyTo(lbytShot, 23)
-        Return lbytShot
-    End Function
-
-    ''' <summary>
-    ''' Blocks of a DXT image: 87400 bytes for DXT1, twice that for DXT5, each block repeated.
-    ''' </summary>
-    Private Function Blocks(ByVal pbytBlock() As Byte) As Byte()
-        Dim lbytImage(87400 * pbytBlock.Length \ 8 - 1) As Byte
-        For i As Integer = 0 To lbytImage.Length - 1
-            lbytImage(i) = pbytBlock(i Mod pbytBlock.Length)
-        Next
-        Return lbytImage
-    End Function
-
-    ''' <summary>
     ''' Runs DalvaLia.exe as frmMain does and returns the .bmp and .dds files it wrote.
     ''' </summary>
     Private Function RunDalvaLia(ByVal pstrMap As String, ByVal pstrFolder As String) As String()
