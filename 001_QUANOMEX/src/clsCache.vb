@@ -222,8 +222,9 @@ Public Class clsCache
 	End Function
 	
 	''' <summary>
-	''' Rewrites Cache.ini through Cache.tmp, dropping only lines whose key equals pstrCache
-	''' exactly. Lines without "=" are kept. Returns True when Cache.ini existed.
+	''' Rewrites Cache.ini through Cache.tmp, dropping only lines whose key is pstrCache or
+	''' pstrCache followed by "-1", as GetFilenameFromCache reads them. Lines without "=" are kept.
+	''' Returns True when Cache.ini existed.
 	''' </summary>
 	Private Function DeleteFromCacheIni(ByVal pstrCache As String, ByVal pstrFolder As String) As Boolean
         Dim lobjNewFile As System.IO.TextWriter
@@ -242,7 +243,7 @@ Public Class clsCache
 			lstrLine=lobjOldFile.ReadLine()
 			Do While lstrLine Is Nothing = False
 				If InStr(lstrLine, "=") > 0 Then
-                                     If Left(lstrLine, InStr(lstrLine, "=") - 1) = pstrCache Then
+                                     If Left(lstrLine, InStr(lstrLine, "=") - 1) = pstrCache Or Left(lstrLine, InStr(lstrLine, "=") - 1) = pstrCache & "-1" Then
                                             'Don't write line to file
                                      Else
                                             lobjNewFile.WriteLine(lstrLine)

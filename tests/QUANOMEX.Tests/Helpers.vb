@@ -120,6 +120,18 @@ Public Module Helpers
     End Function
 
     ''' <summary>
+    ''' Clicks a list's row at its left edge, where the expand and collapse icon is.
+    ''' </summary>
+    Public Sub ClickIcon(ByVal pfrmMain As frmMain, ByVal plvwList As ListView, ByVal pintRow As Integer)
+        Dim lobjBounds As Rectangle = plvwList.Items(pintRow).Bounds
+        CallPrivate(pfrmMain, plvwList.Name & "_MouseDown", plvwList, New MouseEventArgs(MouseButtons.Left, 1, 5, lobjBounds.Y + 2, 0))
+    End Sub
+
+    Public Function Texts(ByVal plvwList As ListView) As String()
+        Return plvwList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+    End Function
+
+    ''' <summary>
     ''' Opens View Installed Files and clicks the type of that name in its tree.
     ''' </summary>
     Public Sub ClickType(ByVal pfrmMain As frmMain, ByVal pstrType As String)
@@ -136,6 +148,37 @@ Public Module Helpers
     End Sub
 
 End Module
+
+''' <summary>
+''' Acts once on the first open form of a type, from a timer on the test's thread, so that a modal
+''' dialog can be filled in and closed.
+''' </summary>
+Public Class WhenShown(Of T As Form)
+    Implements IDisposable
+
+    Private ReadOnly mobjAction As Action(Of T)
+    Private WithEvents mobjTimer As New Timer
+
+    Public Sub New(ByVal pobjAction As Action(Of T))
+        mobjAction = pobjAction
+        mobjTimer.Interval = 50
+        mobjTimer.Start()
+    End Sub
+
+    Private Sub mobjTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mobjTimer.Tick
+        For Each lobjForm As Form In New Collections.ArrayList(Application.OpenForms)
+            If TypeOf lobjForm Is T And lobjForm.Visible Then
+                mobjTimer.Stop()
+                mobjAction(CType(lobjForm, T))
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjTimer.Dispose()
+    End Sub
+End Class
 
 ''' <summary>
 ''' Answers the message boxes that the code under test shows: a timer on the test's thread finds
