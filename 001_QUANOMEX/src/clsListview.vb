@@ -99,7 +99,7 @@ Public Class clsListview
                     Dim mclsListView As clsListview
                     Select Case mstrAction
                         Case "+" ' expanded.. collapse
-                            For Each mlviItemToDelete In plvwListview.Items
+                            For Each mlviItemToDelete In New ArrayList(plvwListview.Items) ' A copy, as rows are removed on the way
                                 If mlviItemToDelete.Tag = "=" & mstrArchive Then
                                     mlviItemToDelete.Remove()
                                 End If
