@@ -12,13 +12,6 @@ Public Class CacheTests
         Return lstrGame
     End Function
 
-    Private Function OpenCache() As frmMain
-        Dim lfrmMain As frmMain = OpenMain()
-        lfrmMain.tabMain.SelectedIndex = 1
-        CallPrivate(lfrmMain, "tabMain_Click", lfrmMain.tabMain, EventArgs.Empty)
-        Return lfrmMain
-    End Function
-
     Private Sub Check(ByVal pfrmMain As frmMain, ByVal ParamArray pstrCacheNames() As String)
         For Each lobjItem As ListViewItem In pfrmMain.lvwCacheList.Items
             lobjItem.Checked = pstrCacheNames.Contains(lobjItem.SubItems(2).Text)
@@ -28,7 +21,7 @@ Public Class CacheTests
     <Fact>
     Public Sub TheCacheListNamesEachUxxThroughCacheIniAndSortsByColumn()
         CacheGame()
-        Using lfrmMain As frmMain = OpenCache()
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 1)
             Dim lobjRows = lfrmMain.lvwCacheList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text & "|" & i.SubItems(2).Text).OrderBy(Function(r) r).ToArray()
             Assert.Equal({"DM-One.ut2|Map|AAA", "Two.utx|Texture|BBB", "Two.utx|Texture|BBB-2"}, lobjRows)
 
@@ -42,7 +35,7 @@ Public Class CacheTests
     <Fact>
     Public Sub InstallingFromTheCacheMovesTheFileDropsItsLineAndLogsIt()
         Dim lstrGame As String = CacheGame()
-        Using lfrmMain As frmMain = OpenCache(), lobjBoxes As New MsgBoxes
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 1), lobjBoxes As New MsgBoxes
             Check(lfrmMain, "AAA", "BBB")
             CallPrivate(lfrmMain, "InstallFromCache", lfrmMain.lvwCacheList.CheckedItems)
 
@@ -64,7 +57,7 @@ Public Class CacheTests
     <Fact>
     Public Sub DeletingFromTheCacheNeedsTheConfirmation()
         Dim lstrGame As String = CacheGame()
-        Using lfrmMain As frmMain = OpenCache()
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 1)
             Check(lfrmMain, "AAA")
             Using lobjBoxes As New MsgBoxes(DialogResult.No)
                 CallPrivate(lfrmMain, "DeleteCacheItems", lfrmMain.lvwCacheList.CheckedItems)
@@ -84,7 +77,7 @@ Public Class CacheTests
     <Fact>
     Public Sub ResyncDropsTheLinesWhoseUxxIsGone()
         Dim lstrGame As String = CacheGame()
-        Using lfrmMain As frmMain = OpenCache(), lobjBoxes As New MsgBoxes
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 1), lobjBoxes As New MsgBoxes
             CallPrivate(lfrmMain, "ResyncCache")
             Assert.Equal("Cache.ini synchronized with Cache Folder", Assert.Single(lobjBoxes.Texts))
             Assert.Equal({"[Cache]", "AAA=DM-One.ut2"}, File.ReadAllLines(lstrGame & "Cache/Cache.ini"))

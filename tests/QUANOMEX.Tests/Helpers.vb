@@ -132,11 +132,19 @@ Public Module Helpers
     End Function
 
     ''' <summary>
+    ''' Selects a tab by its header, as a click does.
+    ''' </summary>
+    Public Function ClickTab(ByVal pfrmMain As frmMain, ByVal pintTab As Integer) As frmMain
+        pfrmMain.tabMain.SelectedIndex = pintTab
+        CallPrivate(pfrmMain, "tabMain_Click", pfrmMain.tabMain, EventArgs.Empty)
+        Return pfrmMain
+    End Function
+
+    ''' <summary>
     ''' Opens View Installed Files and clicks the type of that name in its tree.
     ''' </summary>
     Public Sub ClickType(ByVal pfrmMain As frmMain, ByVal pstrType As String)
-        pfrmMain.tabMain.SelectedIndex = 2
-        CallPrivate(pfrmMain, "tabMain_Click", pfrmMain.tabMain, EventArgs.Empty)
+        ClickTab(pfrmMain, 2)
         Application.DoEvents()
         For Each lobjGroup As TreeNode In pfrmMain.tvwFolders.Nodes(0).Nodes
             For Each lobjType As TreeNode In lobjGroup.Nodes

@@ -52,18 +52,11 @@ Public Class InstalledFilesTests
         Return lstrGame
     End Function
 
-    Private Function OpenLog() As frmMain
-        Dim lfrmMain As frmMain = OpenMain()
-        lfrmMain.tabMain.SelectedIndex = 3
-        CallPrivate(lfrmMain, "tabMain_Click", lfrmMain.tabMain, EventArgs.Empty)
-        Return lfrmMain
-    End Function
-
     <Fact>
     Public Sub TheLogShowsArchivesExpandableAndFilesGoneAsUninstalled()
         Dim lstrArchive As String = Nothing
         Dim lstrGame As String = LogGame(lstrArchive)
-        Using lfrmMain As frmMain = OpenLog()
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 3)
             Assert.Equal({lstrArchive, "    " & lstrGame & "Maps/DM-A.ut2", "    " & lstrGame & "Maps/DM-B.ut2", "    " & lstrGame & "Maps/DM-Gone.ut2", "Cache - 01 Jan 2003 10:00:00", "    " & lstrGame & "Textures/C.utx"}, Texts(lfrmMain.lvwInstallLog))
             Assert.Equal("Uninstalled", lfrmMain.lvwInstallLog.Items(3).SubItems(1).Text)
             Assert.NotEqual("Uninstalled", lfrmMain.lvwInstallLog.Items(1).SubItems(1).Text)
@@ -80,7 +73,7 @@ Public Class InstalledFilesTests
         Dim lstrArchive As String = Nothing
         Dim lstrGame As String = LogGame(lstrArchive)
         File.Delete(lstrGame & "Maps/DM-Gone.ut2")
-        Using lfrmMain As frmMain = OpenLog()
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 3)
             lfrmMain.lvwInstallLog.Items(1).Selected = True
             Using lobjBoxes As New MsgBoxes(DialogResult.No)
                 CallPrivate(lfrmMain, "Delete_LogItem")
@@ -106,7 +99,7 @@ Public Class InstalledFilesTests
         Dim lstrArchive As String = Nothing
         Dim lstrGame As String = LogGame(lstrArchive)
         File.WriteAllText(lstrGame & "Maps/DM-Gone.ut2", "")
-        Using lfrmMain As frmMain = OpenLog(), lobjBoxes As New MsgBoxes(DialogResult.Yes)
+        Using lfrmMain As frmMain = ClickTab(OpenMain(), 3), lobjBoxes As New MsgBoxes(DialogResult.Yes)
             lfrmMain.lvwInstallLog.Items(0).Selected = True
             CallPrivate(lfrmMain, "Delete_LogItem")
             Assert.False(File.Exists(lstrArchive))
