@@ -279,13 +279,15 @@ Public Class clsCache
 
 
     ''' <summary>
-    ''' Drops Cache.ini entries whose key has no .uxx file of the same name in the cache folder.
-    ''' Lines without "=" are kept.
+    ''' Drops Cache.ini entries whose key has no .uxx file of the same name in the cache folder, a
+    ''' key ending in "-1" naming the .uxx without it, as GetFilenameFromCache reads it. Lines
+    ''' without "=" are kept.
     ''' </summary>
     Public Function ResyncCacheIni(ByVal pstrFolder As String) As Boolean
         Dim objNewFile As System.IO.TextWriter
         Dim objOldFile As System.IO.TextReader
         Dim strLine As String
+        Dim strKey As String
 
         If System.IO.File.Exists(pstrFolder & "Cache\Cache.ini") = True Then
             objOldFile = System.IO.File.OpenText(pstrFolder & "Cache\Cache.ini")
@@ -299,7 +301,9 @@ Public Class clsCache
             strLine = objOldFile.ReadLine()
             Do While strLine Is Nothing = False
                 If InStr(strLine, "=") > 0 Then
-                    If System.IO.File.Exists(pstrFolder & "Cache\" & Left(strLine, InStr(strLine, "=") - 1) & ".uxx") Then
+                    strKey = Left(strLine, InStr(strLine, "=") - 1)
+                    If Right(strKey, 2) = "-1" Then strKey = Left(strKey, Len(strKey) - 2)
+                    If System.IO.File.Exists(pstrFolder & "Cache\" & strKey & ".uxx") Then
                         objNewFile.WriteLine(strLine)
                     End If
                 Else

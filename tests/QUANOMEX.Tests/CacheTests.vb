@@ -80,7 +80,7 @@ Public Class CacheTests
         Using lfrmMain As frmMain = ClickTab(OpenMain(), 1), lobjBoxes As New MsgBoxes
             CallPrivate(lfrmMain, "ResyncCache")
             Assert.Equal("Cache.ini synchronized with Cache Folder", Assert.Single(lobjBoxes.Texts))
-            Assert.Equal({"[Cache]", "AAA=DM-One.ut2"}, File.ReadAllLines(lstrGame & "Cache/Cache.ini"))
+            Assert.Equal({"[Cache]", "AAA=DM-One.ut2", "BBB-1=Two.utx"}, File.ReadAllLines(lstrGame & "Cache/Cache.ini"))
         End Using
     End Sub
 
