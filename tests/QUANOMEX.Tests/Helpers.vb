@@ -101,6 +101,20 @@ Public Module Helpers
         Return lbytImage
     End Function
 
+    ''' <summary>
+    ''' Checks every archive in the download list, installs them as the Install button does, and
+    ''' returns the result list's XML.
+    ''' </summary>
+    Public Function Install(ByVal pfrmMain As frmMain) As XmlDocument
+        For Each lobjItem As ListViewItem In pfrmMain.lvwExtractFiles.Items
+            lobjItem.Checked = True
+        Next
+        CallPrivate(pfrmMain, "ExtractFiles", pfrmMain.lvwExtractFiles.CheckedItems)
+        Dim lobjResult As New XmlDocument
+        lobjResult.LoadXml(CStr(pfrmMain.lvwInstalledFiles.Tag))
+        Return lobjResult
+    End Function
+
     Public Function CallPrivate(ByVal pobjTarget As Object, ByVal pstrName As String, ByVal ParamArray pobjArgs() As Object) As Object
         Return pobjTarget.GetType().GetMethod(pstrName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(pobjTarget, pobjArgs)
     End Function

@@ -13,16 +13,6 @@ Public Class LaunchTests
         Return Nothing
     End Function
 
-    Private Function Install(ByVal pfrmMain As frmMain) As XmlDocument
-        For Each lobjItem As ListViewItem In pfrmMain.lvwExtractFiles.Items
-            lobjItem.Checked = True
-        Next
-        CallPrivate(pfrmMain, "ExtractFiles", pfrmMain.lvwExtractFiles.CheckedItems)
-        Dim lobjResult As New XmlDocument
-        lobjResult.LoadXml(CStr(pfrmMain.lvwInstalledFiles.Tag))
-        Return lobjResult
-    End Function
-
     <Fact>
     Public Sub InstallingARarExtractsItsFilesAndADamagedOneIsReported()
         Dim lstrGame As String = NewGame()

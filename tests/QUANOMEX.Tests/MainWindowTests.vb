@@ -43,8 +43,7 @@ Public Class MainWindowTests
         SetValue("Download_Dir", lstrDownloads)
 
         Using lfrmMain As frmMain = OpenMain()
-            lfrmMain.lvwExtractFiles.Items(0).Checked = True
-            CallPrivate(lfrmMain, "ExtractFiles", lfrmMain.lvwExtractFiles.CheckedItems)
+            Dim lobjResult As XmlDocument = Install(lfrmMain)
 
             Assert.Equal("map", File.ReadAllText(lstrGame & "Maps/DM-Test.ut2"))
             Assert.Equal("tex", File.ReadAllText(lstrGame & "Textures/Test.utx"))
@@ -53,8 +52,6 @@ Public Class MainWindowTests
             Assert.Equal({"[DecoText]", "Bob=""Name: Bob Age: 20 Race: Human Data: fast"""}, File.ReadAllLines(lstrGame & "System/XPlayers.INT"))
             Assert.False(File.Exists(lstrGame & "unknown.xyz"))
 
-            Dim lobjResult As New XmlDocument
-            lobjResult.LoadXml(CStr(lfrmMain.lvwInstalledFiles.Tag))
             Assert.EndsWith("Pack.zip", lobjResult.SelectSingleNode("/extracted/archive").Attributes("name").Value)
             Assert.Equal("Yes", lobjResult.SelectSingleNode("//file[@name='DM-Test.ut2']").Attributes("installed").Value)
             Assert.Equal("Merged", lobjResult.SelectSingleNode("//file[@name='xmaps.int']").Attributes("installed").Value)
@@ -79,15 +76,14 @@ Public Class MainWindowTests
         SetValue("Download_Dir", lstrDownloads)
 
         Using lfrmMain As frmMain = OpenMain()
-            lfrmMain.lvwExtractFiles.Items(0).Checked = True
             Using lobjBoxes As New MsgBoxes(DialogResult.No)
-                CallPrivate(lfrmMain, "ExtractFiles", lfrmMain.lvwExtractFiles.CheckedItems)
+                Install(lfrmMain)
                 Assert.Contains("Replace this file?", Assert.Single(lobjBoxes.Texts))
             End Using
             Assert.Equal("installed", File.ReadAllText(lstrGame & "Maps/DM-Test.ut2"))
 
             Using lobjBoxes As New MsgBoxes(DialogResult.Yes)
-                CallPrivate(lfrmMain, "ExtractFiles", lfrmMain.lvwExtractFiles.CheckedItems)
+                Install(lfrmMain)
             End Using
             Assert.Equal("older", File.ReadAllText(lstrGame & "Maps/DM-Test.ut2"))
         End Using

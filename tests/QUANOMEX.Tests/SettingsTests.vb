@@ -123,8 +123,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub ResultRowsCollapseAndExpandAndTheTempFolderGoesOnClose()
         Dim lfrmMain As frmMain = DownloadList()
-        CallPrivate(lfrmMain, "mnuInstallSelectAll_Click", Nothing, EventArgs.Empty)
-        CallPrivate(lfrmMain, "ExtractFiles", lfrmMain.lvwExtractFiles.CheckedItems)
+        Install(lfrmMain)
         Assert.Equal(6, lfrmMain.lvwInstalledFiles.Items.Count)
         ClickIcon(lfrmMain, lfrmMain.lvwInstalledFiles, 0)
         Assert.Equal(5, lfrmMain.lvwInstalledFiles.Items.Count)
