@@ -21,7 +21,8 @@ Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(\".ogg\").SetValue(\"\", \"Ogg
 Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(@\"OggFile\shell\open\command\").SetValue(\"\", \"$run/Player.exe \\\"%1\\\"\");"
 port=${UPDATE_SITE_PORT:-8731}
 mono "$top/stubs/UpdateSite/bin/Debug/UpdateSite.exe" "$top/stubs/UpdateSite/site" "$port" > "$run/updatesite.log" 2>&1 &
-trap 'kill $! 2>/dev/null' EXIT
+site=$!
+trap 'kill $site 2>/dev/null' EXIT
 export http_proxy=http://127.0.0.1:$port
 if [ -z "$DISPLAY" ]; then
   Xvfb :99 -screen 0 1280x1024x24 > /dev/null 2>&1 &
