@@ -265,6 +265,7 @@ CloseFunction:
             End Select
 
             'Now for file copying etc
+            lstrFileType = lobjUt2003.FileType(lstrFile)
             If lblnJustCopy Then
                 lstrDir = pstrDestination & lobjUt2003.FileDir(lstrFile) & "\"
 
@@ -305,8 +306,6 @@ CloseFunction:
                     lobjFileInfoNew = Nothing
                     lobjFileInfoExisting = Nothing
                 End If
-
-                lstrFileType = lobjUt2003.FileType(lstrFile)
 
                 'lblnNoCopy set during confirmation check for older files (if enabled)
                 If lblnNoCopy Then

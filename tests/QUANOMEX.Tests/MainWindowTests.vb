@@ -39,7 +39,7 @@ Public Class MainWindowTests
         Dim lstrDownloads As String = NewTempDir()
         File.WriteAllText(lstrGame & "System/xmaps.int", "[Maps]" & vbCrLf & "Old=1" & vbCrLf & "Kept=2" & vbCrLf & "[Other]" & vbCrLf & "Z=3" & vbCrLf)
         MakeZip(lstrDownloads & "Pack.zip", "Maps/DM-Test.ut2", "map", "Test.utx", "tex", "Test.ogg", "song", "xmaps.int", "[Maps]" & vbCrLf & "Old=new" & vbCrLf & "Added=4" & vbCrLf & "[New]" & vbCrLf & "K=5" & vbCrLf, _
-            "readme.txt", "Bob=""Name: Bob Age: 20 Race: Human Data: fast""" & vbCrLf & "Other=plain" & vbCrLf, "unknown.xyz", "?")
+            "readme.txt", "Bob=""Name: Bob Age: 20 Race: Human Data: fast""" & vbCrLf & "Other=plain" & vbCrLf, "unknown.xyz", "?", "Extra.dat", "data")
         SetValue("Download_Dir", lstrDownloads)
 
         Using lfrmMain As frmMain = OpenMain()
@@ -57,7 +57,9 @@ Public Class MainWindowTests
             Assert.Equal("Merged", lobjResult.SelectSingleNode("//file[@name='xmaps.int']").Attributes("installed").Value)
             Assert.Equal("Merged with XPlayers.INT", lobjResult.SelectSingleNode("//file[@name='readme.txt']").Attributes("installed").Value)
             Assert.Equal("No", lobjResult.SelectSingleNode("//file[@name='unknown.xyz']").Attributes("installed").Value)
-            Assert.Equal(7, lfrmMain.lvwInstalledFiles.Items.Count)
+            Assert.Equal("Unknown", lobjResult.SelectSingleNode("//file[@name='Extra.dat']").Attributes("type").Value)
+            Assert.Equal("No", lobjResult.SelectSingleNode("//file[@name='Extra.dat']").Attributes("installed").Value)
+            Assert.Equal(8, lfrmMain.lvwInstalledFiles.Items.Count)
 
             Dim lobjLog As New XmlDocument
             lobjLog.Load(Path.Combine(Application.StartupPath, "InstallLog.xml"))
