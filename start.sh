@@ -16,9 +16,11 @@ cp "$top/stubs/Recorder/bin/Debug/Recorder.exe" "$run/Player.exe"
 # MONO_PATH: Mono takes the folder of "...\DalvaLia.exe" or "...\Unrar.exe" for one level up, so
 # the helpers find the assemblies beside them through it.
 export MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all MONO_PATH=$bin
-csharp -e "var k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\Unreal Technology\Installed Apps\UT2003\"); k.SetValue(\"Folder\", \"$run/UT2003\");
-Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(\".ogg\").SetValue(\"\", \"OggFile\");
-Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(@\"OggFile\shell\open\command\").SetValue(\"\", \"$run/Player.exe \\\"%1\\\"\");"
+# Mono keeps each key as <hive>/<key path in lower case>/values.xml under MONO_REGISTRY_PATH.
+reg() { mkdir -p "$run/registry/$1" && printf '<values>\n<value name="%s"\ntype="string">%s</value>\n</values>\n' "$2" "$3" > "$run/registry/$1/values.xml"; }
+reg "LocalMachine/software/unreal technology/installed apps/ut2003" Folder "$run/UT2003"
+reg ClassesRoot/.ogg "" OggFile
+reg ClassesRoot/oggfile/shell/open/command "" "$run/Player.exe &quot;%1&quot;"
 port=${UPDATE_SITE_PORT:-8731}
 mono "$top/stubs/UpdateSite/bin/Debug/UpdateSite.exe" "$top/stubs/UpdateSite/site" "$port" > "$run/updatesite.log" 2>&1 &
 site=$!
