@@ -24,8 +24,9 @@ Module Screenshots
             Directory.CreateDirectory(lstrTempDir)
         End If
 
+        Dim lbinReader As BinaryReader = Nothing
         Try
-            Dim lbinReader As New BinaryReader(File.OpenRead(lstrUT2))
+            lbinReader = New BinaryReader(File.OpenRead(lstrUT2))
             ' The whole file is held in memory for the search, while the reader stays open for the
             ' header seeks below.
             Dim lbytFile As Byte() = lbinReader.ReadBytes(lbinReader.BaseStream.Length)
@@ -102,11 +103,14 @@ Module Screenshots
                             ' Names are the source base name, an underscore and the image count.
                             Dim lstrFile As String = lstrTempDir & Path.GetFileNameWithoutExtension(lstrUT2) & "_" & lshtImages
                             Dim lbinWriter As New BinaryWriter(File.Create(lstrFile & ".dds"))
-                            'Writes header...
-                            lbinWriter.BaseStream.Write(lbytDDSHeader, 0, 128)
-                            lbinWriter.BaseStream.Write(lbytImage, 0, 87400)
-                            lbinWriter.Flush()
-                            lbinWriter.Close()
+                            Try
+                                'Writes header...
+                                lbinWriter.BaseStream.Write(lbytDDSHeader, 0, 128)
+                                lbinWriter.BaseStream.Write(lbytImage, 0, 87400)
+                                lbinWriter.Flush()
+                            Finally
+                                lbinWriter.Close()
+                            End Try
                             lbinWriter = Nothing
                             ReDim lbytImage(0)
                             lbytImage = Nothing
@@ -130,26 +134,29 @@ Module Screenshots
                             Call CreateBMPHeader(lbytBitHeader)
                             Dim lstrFile As String = lstrTempDir & Path.GetFileNameWithoutExtension(lstrUT2) & "_" & lshtImages
                             Dim lbinWriter As New BinaryWriter(File.Create(lstrFile & ".bmp"))
-                            'Writes header...
-                            lbinWriter.BaseStream.Write(lbytBitHeader, 0, 54)
-                            Dim lngStarted As Int16
-                            Dim lngCounter As Int32
-                            Dim lbytLineImage() As Byte
-                            lngStarted = 0
-                            lngCounter = 255
-                            ' Rows go out from 255 down to 0 because a bitmap stores its bottom
-                            ' row first.
-                            Do
-                                lngStarted = lngStarted + 1
-                                ReDim lbytLineImage(2048 - 1)
-                                For i As Int32 = lngCounter * (2048) To (lngCounter * (2048)) + 2048 - 1
-                                    lbytLineImage(i - (lngCounter * (2048))) = lbytImage(i)
-                                Next
-                                lbinWriter.BaseStream.Write(lbytLineImage, 0, 2048)
-                                lngCounter -= 1
-                            Loop Until lngCounter < 0
-                            lbinWriter.Flush()
-                            lbinWriter.Close()
+                            Try
+                                'Writes header...
+                                lbinWriter.BaseStream.Write(lbytBitHeader, 0, 54)
+                                Dim lngStarted As Int16
+                                Dim lngCounter As Int32
+                                Dim lbytLineImage() As Byte
+                                lngStarted = 0
+                                lngCounter = 255
+                                ' Rows go out from 255 down to 0 because a bitmap stores its bottom
+                                ' row first.
+                                Do
+                                    lngStarted = lngStarted + 1
+                                    ReDim lbytLineImage(2048 - 1)
+                                    For i As Int32 = lngCounter * (2048) To (lngCounter * (2048)) + 2048 - 1
+                                        lbytLineImage(i - (lngCounter * (2048))) = lbytImage(i)
+                                    Next
+                                    lbinWriter.BaseStream.Write(lbytLineImage, 0, 2048)
+                                    lngCounter -= 1
+                                Loop Until lngCounter < 0
+                                lbinWriter.Flush()
+                            Finally
+                                lbinWriter.Close()
+                            End Try
                             lbinWriter = Nothing
                             ReDim lbytImage(0)
                             lbytImage = Nothing
@@ -169,6 +176,7 @@ Module Screenshots
             lbinReader = Nothing
             Console.WriteLine("Elapsed Ticks : " & Environment.TickCount - lngStartTicks)
         Catch ex As Exception
+            If Not lbinReader Is Nothing Then lbinReader.Close()
             Console.WriteLine("Error : " & ex.Message())
             Console.WriteLine("Elapsed Ticks : " & Environment.TickCount - lngStartTicks)
         End Try

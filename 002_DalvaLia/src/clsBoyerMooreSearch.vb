@@ -45,8 +45,9 @@ Public Class clsBoyerMooreSearch
                 For i = 1 To mintFindLen
                     'Compare only those characters which are not wildcards. 
                     If mbytToFind(i - 1) <> mbytWildCard Then
-                        strToFind &= Hex(mbytToFind(i - 1))    'Add values
-                        strPossibleMatch &= Hex(mbytToSearch(mintIndex - mintFindLen + i))
+                        'Two digits a byte, so no two byte runs give the same text
+                        strToFind &= Hex(mbytToFind(i - 1)).PadLeft(2, "0"c)    'Add values
+                        strPossibleMatch &= Hex(mbytToSearch(mintIndex - mintFindLen + i)).PadLeft(2, "0"c)
                     End If
                 Next i
                 'Compare the two values 
@@ -68,9 +69,9 @@ Public Class clsBoyerMooreSearch
         Return blnResult
     End Function
 
-    'Resets the index to avoid asserts
+    'Resets the index to the last byte of the first candidate
     Public Sub ResetIndex()
-        mintIndex = mintFindLen + 1
+        mintIndex = Math.Max(mintFindLen - 1, 0)
     End Sub
 
     'Property to sent value to find

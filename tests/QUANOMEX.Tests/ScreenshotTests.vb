@@ -97,6 +97,19 @@ Public Class ScreenshotTests
         Assert.True(lobjFinder.FindNext)
         Assert.Equal(3L, lobjFinder.Position)
         Assert.False(lobjFinder.FindNext)
+
+        ' A match at the very start, a wildcard as the last byte, and bytes below 16 beside others.
+        lobjFinder.ToFind = New Byte() {64, 128}
+        lobjFinder.ToSearch = New Byte() {64, 128, 0}
+        Assert.True(lobjFinder.FindNext)
+        Assert.Equal(0L, lobjFinder.Position)
+        lobjFinder.ToFind = New Byte() {1, 255}
+        lobjFinder.ToSearch = New Byte() {9, 1, 7}
+        Assert.True(lobjFinder.FindNext)
+        Assert.Equal(1L, lobjFinder.Position)
+        lobjFinder.ToFind = New Byte() {1, 35, 4}
+        lobjFinder.ToSearch = New Byte() {9, 9, 9, 18, 3, 4}
+        Assert.False(lobjFinder.FindNext)
     End Sub
 
 End Class
