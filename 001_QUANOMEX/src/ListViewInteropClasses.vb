@@ -8,22 +8,23 @@ Public Class clsTreeView
 
         ' Redraw is held off until all nodes are added and expanded.
         ptvwTreeView.BeginUpdate()
+        Try
+            lxmlDocument = New Xml.XmlDocument
+            ' External DTDs and entities are not fetched while the favourites XML is parsed.
+            lxmlDocument.XmlResolver = Nothing
+            lxmlDocument.LoadXml(pstrXML)
 
-        lxmlDocument = New Xml.XmlDocument
-        ' External DTDs and entities are not fetched while the favourites XML is parsed.
-        lxmlDocument.XmlResolver = Nothing
-        lxmlDocument.LoadXml(pstrXML)
+            ' Only a root element named ut2003 is walked; any other root gives an empty tree.
+            Call IterateNodes(lxmlDocument.SelectNodes("/ut2003"), ptvwTreeView, Nothing)
 
-        ' Only a root element named ut2003 is walked; any other root gives an empty tree.
-        Call IterateNodes(lxmlDocument.SelectNodes("/ut2003"), ptvwTreeView, Nothing)
+            ptvwTreeView.ExpandAll()
+            ' The source XML is kept on the tree so it can be used again later.
+            ptvwTreeView.Tag = pstrXML
 
-        ptvwTreeView.ExpandAll()
-        ' The source XML is kept on the tree so it can be used again later.
-        ptvwTreeView.Tag = pstrXML
-
-        lxmlDocument = Nothing
-
-        ptvwTreeView.EndUpdate()
+            lxmlDocument = Nothing
+        Finally
+            ptvwTreeView.EndUpdate()
+        End Try
 
     End Function
 

@@ -120,7 +120,8 @@ Public Class clsCache
                                      System.IO.File.Copy(lstrDestination, lstrInstallPath, True)
                                      System.IO.File.Delete(lstrDestination)
 
-                                     DeleteFromCacheIni(lstrCacheName, lstrPath)
+                                     ' Cache.ini keys hold no dash suffix.
+                                     DeleteFromCacheIni(Split(lstrCacheName, "-")(0), lstrPath)
 
                                      lobjExtract = New clsExtract
                                      lobjExtract.LogFile("Cache - " & Format(ldatNow, "dd MMM yyyy HH:mm:ss"), lstrInstallPath)

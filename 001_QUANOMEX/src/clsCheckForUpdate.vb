@@ -65,16 +65,19 @@ Public Class clsCheckForUpdate
 		
 		lobjRequest = System.Net.WebRequest.Create(mstrURL)
     		lobjResponse = lobjRequest.GetResponse()
-     		lobjStreamReader = New IO.StreamReader(lobjResponse.GetResponseStream())
+		' Closing the response, on a failed read too, closes its stream.
+		Try
+     			lobjStreamReader = New IO.StreamReader(lobjResponse.GetResponseStream())
 
-    		lstrPage = lobjStreamReader.ReadToEnd()
-		' The entire trimmed page is taken as the version, so the page must hold only the number.
-		lstrPage = lstrPage.Trim
+    			lstrPage = lobjStreamReader.ReadToEnd()
+			' The entire trimmed page is taken as the version, so the page must hold only the number.
+			lstrPage = lstrPage.Trim
          
-     		lobjStreamReader.Close()
-     		lobjStreamReader = Nothing
-
-    		lobjResponse.Close()
+     			lobjStreamReader.Close()
+     			lobjStreamReader = Nothing
+		Finally
+    			lobjResponse.Close()
+		End Try
     		lobjResponse = Nothing
 		
 		lobjRequest = Nothing
@@ -84,8 +87,8 @@ Public Class clsCheckForUpdate
 	
 	''' <summary>
 	''' Compares parts from the left and stops at the first difference, e.g. 1.4 against 1.10 gives
-	''' True since 10 &gt; 4. Latest must have at least as many parts as current, or indexing
-	''' throws. If all compared parts match, the result stays True.
+	''' True since 10 &gt; 4. A missing part counts as 0, so 1.2 and 1.2.0 are the same version.
+	''' If all parts match, the result stays False.
 	''' </summary>
 	Private Function NewerVersion() As Boolean
         Dim lintLoop As Integer
@@ -101,14 +104,18 @@ Public Class clsCheckForUpdate
 		
 		astrCurrent = mstrCurrentVersion.Split("."c)
 		astrLatest = mstrLatestVersion.Split("."c)
+		lintLoop = Math.Max(UBound(astrCurrent), UBound(astrLatest))
+		ReDim Preserve astrCurrent(lintLoop)
+		ReDim Preserve astrLatest(lintLoop)
 		
-		blnResult = True
+		blnResult = False
 		
 		For lintLoop = 0 To UBound(astrCurrent)
 			If Convert.ToInt32(astrLatest(lintLoop)) < Convert.ToInt32(astrCurrent(lintLoop)) Then
 				blnResult = False
 				Exit For
 			ElseIf Convert.ToInt32(astrLatest(lintLoop)) <> Convert.ToInt32(astrCurrent(lintLoop)) Then
+				blnResult = True
 				'Found one section where one is bigger/smaller than
 				'the other, so we don't need to check any more text
 				Exit For

@@ -57,7 +57,7 @@ Public Class clsShell
 
     ''' <summary>
     ''' The folder must end with a path separator, since "System\..." is appended directly.
-    ''' Extensions are compared in lower case.
+    ''' Extensions are compared in lower case. Returns True once the file was started or shown.
     ''' </summary>
     Public Function LaunchFile(ByVal pstrPath As String, ByVal pstrUT2003Folder As String, ByVal pfrm As Form) As Boolean
         ' Launch the File according to registered viewer
@@ -68,6 +68,7 @@ Public Class clsShell
         If strExt = ".ut2" Then
 
             ' Dont forget to add the bots!
+            Dim wndState As FormWindowState
             Try
                 Dim lngBots As Integer
 
@@ -77,7 +78,6 @@ Public Class clsShell
 
                 ' Start a process, and wait for it to finish
                 Dim objProcess As System.Diagnostics.Process
-                Dim wndState As FormWindowState
                 wndState = pfrm.WindowState
 
                 ' WaitForExit blocks the UI thread, so the caller's form is minimized while the
@@ -91,8 +91,10 @@ Public Class clsShell
 
                 objProcess = Nothing
                 pfrm.WindowState = wndState
+                LaunchFile = True
 
             Catch ex As Exception
+                pfrm.WindowState = wndState
                 MsgBox("Unable to start map", MsgBoxStyle.Information)
             End Try
 
@@ -101,6 +103,7 @@ Public Class clsShell
             Try
                 ' The installer is not waited for, so this returns as soon as it starts.
                 System.Diagnostics.Process.Start(pstrUT2003Folder & "System\Setup.exe", "install " & chr(34) & pstrPath & chr(34))
+                LaunchFile = True
             Catch ex As Exception
                 MsgBox("Unable to install ut2mod", MsgBoxStyle.Information)
             End Try
@@ -111,6 +114,8 @@ Public Class clsShell
 
             If Not objSh.ShellFile(pstrPath) Then
                 MsgBox("QUANOMEX was unable to start this file", MsgBoxStyle.Information)
+            Else
+                LaunchFile = True
             End If
 
             objSh = Nothing
@@ -125,6 +130,7 @@ Public Class clsShell
             newfrm.strFilename = pstrPath
             newfrm.Show()
             newfrm = Nothing
+            LaunchFile = True
 
         Else
             ' Don't know how to open this

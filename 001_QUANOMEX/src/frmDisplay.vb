@@ -54,9 +54,14 @@ Public Class frmDisplay
                 Dim objStream As System.IO.FileStream
 
                 objStream = System.IO.File.OpenRead(Value)
-                Me.PictureBox1.Image = System.Drawing.Image.FromStream(objStream)
-
-                objStream.Close()
+                ' The image is copied, so it needs the stream no more and the file is not held open.
+                Try
+                    Using lobjImage As System.Drawing.Image = System.Drawing.Image.FromStream(objStream)
+                        Me.PictureBox1.Image = New System.Drawing.Bitmap(lobjImage)
+                    End Using
+                Finally
+                    objStream.Close()
+                End Try
                 objStream = Nothing
 
                 ' resize to image

@@ -27,11 +27,16 @@ Public Class Thumbnail
         InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' Disposes the previews and their images, an image handed to AddImage too.
+    ''' </summary>
     Sub Clear()
         Dim mctlControl As Control
 
-        For Each mctlControl In pnlScroll.Controls
-            RemoveHandler mctlControl.Click, AddressOf ClickHandler
+        For Each mctlControl In New ArrayList(pnlScroll.Controls)
+            RemoveHandler mctlControl.DoubleClick, AddressOf ClickHandler
+            CType(mctlControl, PictureBox).Image.Dispose()
+            mctlControl.Dispose()
         Next
 
         pnlScroll.Controls.Clear()
@@ -67,10 +72,16 @@ Public Class Thumbnail
         mpicImage.Top = 72 * mintCount
         mpicImage.Tag = Filename
 
-        ' Use fstream to read image - this prevents the file being locked in the temp dir
+        ' Use fstream to read image - this prevents the file being locked in the temp dir. The
+        ' image is copied, since an image read from a stream needs that stream open.
         Dim inFileStream As FileStream = File.OpenRead(Filename)
-        mpicImage.Image = Image.FromStream(inFileStream)
-        inFileStream.Close()
+        Try
+            Using lobjImage As Image = Image.FromStream(inFileStream)
+                mpicImage.Image = New Bitmap(lobjImage)
+            End Using
+        Finally
+            inFileStream.Close()
+        End Try
         inFileStream = Nothing
 
         mpicImage.SizeMode = PictureBoxSizeMode.StretchImage

@@ -67,6 +67,9 @@ Public Class UpdateTests
         Assert.False(Latest("1.0.0.1"))
         Assert.False(Latest("1.0.0.2"))
         Assert.False(Latest("2.0"))
+        ' Parts compare as numbers, and a missing part counts as 0.
+        Assert.False(Latest("1.0.0.01"))
+        Assert.False(Latest("1.0.0.1.0"))
     End Sub
 
     <Fact>
