@@ -370,8 +370,8 @@ CloseFunction:
         'and a string containing the content of the object line in a file, return the object
         'node, or nothing if it doesn't exist
         Dim lobjXmlNodeObject As XmlNode
-        Dim lintSong As Integer
-        Dim lintFinger As Integer
+        Dim lintSearch As Integer
+        Dim lintFind As Integer
         Dim lobjXmlNodeObjectSet As XmlNodeList
         Dim larrSearchArray() As String
         Dim lstrSearchValue As String
@@ -399,18 +399,18 @@ CloseFunction:
             lblnClass = False
             lblnMetaClass = False
             lblnName = False
-            For lintSong = 0 To UBound(larrSearchArray)
-                For lintFinger = 0 To UBound(larrFindArray)
+            For lintSearch = 0 To UBound(larrSearchArray)
+                For lintFind = 0 To UBound(larrFindArray)
                     lblnMatched = True
-                    If lblnMatched = (LCase(larrSearchArray(lintSong)) = "class" And LCase(larrFindArray(lintFinger)) = "class") Then
+                    If lblnMatched = (LCase(larrSearchArray(lintSearch)) = "class" And LCase(larrFindArray(lintFind)) = "class") Then
                         lblnClass = True
-                    ElseIf lblnMatched = (LCase(larrSearchArray(lintSong)) = "metaclass" And LCase(larrFindArray(lintFinger)) = "metaclass") Then
+                    ElseIf lblnMatched = (LCase(larrSearchArray(lintSearch)) = "metaclass" And LCase(larrFindArray(lintFind)) = "metaclass") Then
                         lblnMetaClass = True
-                    ElseIf lblnMatched = (LCase(larrSearchArray(lintSong)) = "name" And LCase(larrFindArray(lintFinger)) = "name") Then
+                    ElseIf lblnMatched = (LCase(larrSearchArray(lintSearch)) = "name" And LCase(larrFindArray(lintFind)) = "name") Then
                         lblnName = True
                     End If
-                Next lintFinger
-            Next lintSong
+                Next lintFind
+            Next lintSearch
 
             If lblnClass And lblnMetaClass And lblnName Then
                 GetObjectNode = lobjXmlNodeObject
@@ -530,8 +530,8 @@ closeFunction:
     End Function
 
     Public Function GetFileList(ByVal pstrFolder As String) As String
-        Dim lstrMemStream As New MemoryStream
-        Dim lobjXmlWriter As New XmlTextWriter(lstrMemStream, System.Text.Encoding.UTF8)
+        Dim lobjMemStream As New MemoryStream
+        Dim lobjXmlWriter As New XmlTextWriter(lobjMemStream, System.Text.Encoding.UTF8)
 
         lobjXmlWriter.WriteStartDocument()
         lobjXmlWriter.WriteStartElement("files")
@@ -543,17 +543,17 @@ closeFunction:
         lobjXmlWriter.WriteEndElement()
         lobjXmlWriter.Flush()
 
-        GetFileList = MemoryStreamToString(lstrMemStream)
+        GetFileList = MemoryStreamToString(lobjMemStream)
 
         lobjXmlWriter.Close()
         lobjXmlWriter = Nothing
 
-        lstrMemStream.Close()
-        lstrMemStream = Nothing
+        lobjMemStream.Close()
+        lobjMemStream = Nothing
     End Function
 
     Private Function IterateDirectoriesForFileList(ByVal pobjXmlWriter As XmlWriter, ByVal pstrFolder As String, ByVal pstrRootFolder As String)
-        Dim lobjThisSubFolder As String
+        Dim lstrSubFolder As String
 
         'Get the files in the directory we've been passed
         AddFilesToOutXML(pobjXmlWriter, pstrRootFolder, Directory.GetFiles(pstrFolder, "*.zip"))
@@ -573,9 +573,9 @@ closeFunction:
         AddFilesToOutXML(pobjXmlWriter, pstrRootFolder, Directory.GetFiles(pstrFolder, "*.upl"))
         AddFilesToOutXML(pobjXmlWriter, pstrRootFolder, Directory.GetFiles(pstrFolder, "*.ka"))
 
-        For Each lobjThisSubFolder In Directory.GetDirectories(pstrFolder)
-            IterateDirectoriesForFileList(pobjXmlWriter, lobjThisSubFolder, pstrRootFolder)
-        Next lobjThisSubFolder
+        For Each lstrSubFolder In Directory.GetDirectories(pstrFolder)
+            IterateDirectoriesForFileList(pobjXmlWriter, lstrSubFolder, pstrRootFolder)
+        Next lstrSubFolder
     End Function
 
     Private Function AddFilesToOutXML(ByVal pobjXmlWriter As XmlWriter, ByVal pstrFolder As String, ByVal pstrFiles() As String) As Boolean

@@ -15,13 +15,8 @@ Public Class clsTemp
     ''' </summary>
     Public Function GetTempDir() As String
 
-        ' Return the Temp Directory - with the FolderName
-        Dim strUser As String
-
         ' Return the Windows Temp Dir and Append the FolderName
-        strUser = System.IO.Path.GetTempPath() + mcstTempFolder
-
-        Return strUser
+        Return System.IO.Path.GetTempPath() + mcstTempFolder
 
     End Function
 
@@ -33,7 +28,7 @@ Public Class clsTemp
             Return True
 
         Catch ex As Exception
-            MsgBox("Error deleting Temporary Directory - " & pstrPath & vbCrLf & "Error Details  - " & ex.Message & vbCrLf & "Please delete the folder manually.", 64)
+            MsgBox("Error deleting Temporary Directory - " & pstrPath & vbCrLf & "Error Details  - " & ex.Message & vbCrLf & "Please delete the folder manually.", MsgBoxStyle.Information)
             Return False
         Finally
 

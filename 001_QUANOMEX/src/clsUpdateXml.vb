@@ -13,7 +13,6 @@ Public Class clsUpdateXml
 
         Dim lblnUpdate As Boolean
         Dim lobjGroupNode As Xml.XmlNode
-        Dim lobjGroup As Xml.XmlNode
         Dim lobjNext As Xml.XmlNode
         Dim lobjImportedNode As Xml.XmlNode
         Dim lobjTypeNode As Xml.XmlNode

@@ -106,7 +106,6 @@ Public Class frmMain
 
     Private Function ExtractFiles(ByVal pobjCollection As Object) As String
         Dim objItem As ListViewItem
-        Dim strList As String
         Dim objRegistry As clsRegistry
         Dim objValidate As clsValidate
         Dim objExtractFiles As clsExtract
@@ -165,7 +164,6 @@ Public Class frmMain
 
     Private Function BrowseToFolder() As Boolean
         Dim tempDialog As clsFolderBrowser
-        Dim tmpstrFolder As String
         Dim objRegistry As clsRegistry
 
         tempDialog = New clsFolderBrowser
@@ -239,7 +237,6 @@ Public Class frmMain
         Dim strXML As String
         Dim objDeleteFiles As clsExtract
         Dim objStream As MemoryStream
-        Dim strFilename As String
         Dim objWriter As XmlTextWriter
 
         Me.Refresh()
@@ -455,7 +452,7 @@ Public Class frmMain
                 lvwManageFiles.ListViewItemSorter = New ListViewStringSort(0, SortOrder.Ascending)
                 objListview = Nothing
 
-                Me.HighlghtOfficialFiles()
+                Me.HighlightOfficialFiles()
                 Me.SaveMemory()
             End If
 
@@ -464,9 +461,9 @@ Public Class frmMain
 
     End Sub
 
-    Private Function HighlghtOfficialFiles() As Object
+    Private Function HighlightOfficialFiles() As Object
         Dim objItem As ListViewItem
-        Dim objNodeList As XmlDocument
+        Dim objDoc As XmlDocument
         Dim objNode As XmlNode
         Dim strFilename As String
         Dim strColour() As String
@@ -478,14 +475,14 @@ Public Class frmMain
             Exit Function
         End If
 
-        objNodeList = New XmlDocument
-        objNodeList.Load("OfficialFiles.xml")
+        objDoc = New XmlDocument
+        objDoc.Load("OfficialFiles.xml")
 
         For Each objItem In Me.lvwManageFiles.Items
             ' Names are lowercased before the lookup, so entries in OfficialFiles.xml only match
             ' if written in lower case.
             strFilename = objItem.Text.ToLower
-            objNode = objNodeList.SelectSingleNode("//file[text()=""" & strFilename & """]")
+            objNode = objDoc.SelectSingleNode("//file[text()=""" & strFilename & """]")
             If Not objNode Is Nothing Then
                 Try
                     ' The parent's colour attribute is "A,R,G,B" with each part 0–255, for example
@@ -499,14 +496,13 @@ Public Class frmMain
             End If
         Next
 
-        objNodeList = Nothing
+        objDoc = Nothing
     End Function
 
     Private Function PerformSearch(ByVal pstrText As String) As Boolean
         Dim objDoc As XmlDocument
         Dim objNodeList As XmlNodeList
         Dim objNode As XmlNode
-        Dim strXML As String
         Dim objStream As MemoryStream
         Dim objWriter As XmlTextWriter
         Dim objListview As clsListview
@@ -606,15 +602,11 @@ Public Class frmMain
     Private Sub lvwManageFiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwManageFiles.SelectedIndexChanged
         Dim objDoc As XmlDocument
         Dim objNode As XmlNode
-        Dim strFilename As String
         Dim strThumbnailDir As String
         Dim i As Short
-        Dim strOutput() As String
         Dim strFullpath As String
-        Dim objShell As clsShell
         Dim intScreenshots As Short
         Dim objProcess As System.Diagnostics.Process
-        Dim strFilelist() As String
 
         ' Previews are built only for a single selection.
         If lvwManageFiles.SelectedItems.Count <> 1 Then Exit Sub
@@ -714,7 +706,6 @@ Public Class frmMain
         Dim objValidate As clsValidate
         Dim objCache As clsCache
         Dim objStream As MemoryStream
-        Dim strName As String
         Dim strInstruction As String
         Dim objWriter As XmlTextWriter
 
@@ -796,7 +787,6 @@ Public Class frmMain
         Dim objValidate As clsValidate
         Dim objCache As clsCache
         Dim objStream As MemoryStream
-        Dim strName As String
         Dim strInstruction As String
         Dim objWriter As XmlTextWriter
 

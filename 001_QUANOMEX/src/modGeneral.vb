@@ -8,7 +8,7 @@ Module modGeneral
         ' Rewind so a stream that was just written is read from the start.
         pobjStream.Position = 0 ' Rewind
         Dim mobjStreamReader As New StreamReader(pobjStream)
-        MemoryStreamToString = mobjStreamReader.ReadToEnd.ToString
+        MemoryStreamToString = mobjStreamReader.ReadToEnd
         ' This also closes pobjStream, so callers cannot use it afterwards.
         mobjStreamReader.Close()
     End Function

@@ -19,8 +19,6 @@ Public Class clsBoyerMooreSearch
     ''' where the search resumes.
     ''' </summary>
     Public Function FindNext() As Boolean
-        Dim blnResult As Boolean
-
         'Reset initial position
         mintPosition = 0
 
@@ -62,11 +60,8 @@ Public Class clsBoyerMooreSearch
             End If
         Loop
 
-        'Copy the result
-        blnResult = found
-
         'Return result
-        Return blnResult
+        Return found
     End Function
 
     'Resets the index to the last byte of the first candidate
