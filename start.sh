@@ -6,7 +6,7 @@
 set -e
 top=$(cd "$(dirname "$0")" && pwd)
 run=$top/.run
-bin=$top/001_QUANOMEX/src/bin/Debug
+bin=$top/QUANOMEX/bin/Debug
 [ -f "$bin/QUANOMEX.exe" ] || dotnet build "$top/QUANOMEX.sln"
 mkdir -p "$run"
 [ -d "$run/UT2003" ] || cp -r "$top/stubs/UT2003" "$run/UT2003"
